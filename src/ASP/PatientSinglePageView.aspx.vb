@@ -5,6 +5,7 @@ Namespace ASP
     <System.Runtime.CompilerServices.CompilerGlobalScope()>
     Public Class emr_patientsinglepageview_aspx
         Inherits Global.EMR_PatientSingleView
+        Implements System.Web.SessionState.IRequiresSessionState
 
         Private Shared __initialized As Boolean
         Private Shared __stringResource As Object

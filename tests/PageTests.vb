@@ -64,9 +64,9 @@ Public Class PageTests
     <Fact>
     Public Sub ScriptParses()
         Dim script As String = Regex.Match(GetPage("pt_no=T9001&ToolType=8"), "<script type=""text/javascript"">(.*?)</script>", RegexOptions.Singleline).Groups(1).Value
-        Dim file As String = Path.GetTempFileName() & ".js"
-        IO.File.WriteAllText(file, script)
-        Dim node As Process = Process.Start(New ProcessStartInfo("node", "--check " & file) With {.UseShellExecute = False})
+        Dim scriptFile As String = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "PageScript.js")
+        File.WriteAllText(scriptFile, script)
+        Dim node As Process = Process.Start(New ProcessStartInfo("node", "--check " & scriptFile) With {.UseShellExecute = False})
         node.WaitForExit()
         Assert.Equal(0, node.ExitCode)
     End Sub

@@ -37,54 +37,44 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlScriptManager1() As ScriptManager
-            Dim result As ScriptManager
             Dim ctrl As New ScriptManager()
             ScriptManager1 = ctrl
             ctrl.ID = "ScriptManager1"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControllblid() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As New HtmlGenericControl("label")
             lblid = ctrl
             ctrl.ID = "lblid"
             CType(ctrl, IAttributeAccessor).SetAttribute("class", "BlueRoundBox")
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControllblname() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As New HtmlGenericControl("label")
             lblname = ctrl
             ctrl.ID = "lblname"
             CType(ctrl, IAttributeAccessor).SetAttribute("class", "RedRoundBox")
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControllbldob() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As New HtmlGenericControl("label")
             lbldob = ctrl
             ctrl.ID = "lbldob"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControllblAge() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As New HtmlGenericControl("label")
             lblAge = ctrl
             ctrl.ID = "lblAge"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
@@ -95,26 +85,22 @@ Namespace ASP
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlupdateProgress1() As UpdateProgress
-            Dim result As UpdateProgress
             Dim ctrl As New UpdateProgress()
             updateProgress1 = ctrl
             ' The template is instantiated each time the progress panel is shown, during
             ' asynchronous postbacks.
             ctrl.ProgressTemplate = New CompiledTemplateBuilder(New BuildTemplateMethod(AddressOf __BuildControl__control2))
             ctrl.ID = "updateProgress1"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         <DebuggerNonUserCode()>
         Private Function __BuildControlhdnRadPrintOpt() As HtmlInputHidden
-            Dim result As HtmlInputHidden
             Dim ctrl As New HtmlInputHidden()
             hdnRadPrintOpt = ctrl
             CType(ctrl, IAttributeAccessor).SetAttribute("type", "hidden")
             ctrl.ID = "hdnRadPrintOpt"
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         ''' <summary>
@@ -123,7 +109,6 @@ Namespace ASP
         ''' </summary>
         <DebuggerNonUserCode()>
         Private Function __BuildControlDivMainPage() As HtmlGenericControl
-            Dim result As HtmlGenericControl
             Dim ctrl As New HtmlGenericControl("iframe")
             DivMainPage = ctrl
             ctrl.ID = "DivMainPage"
@@ -131,8 +116,7 @@ Namespace ASP
             CType(ctrl, IAttributeAccessor).SetAttribute("class", "LGShadow")
             Dim parser As IParserAccessor = ctrl
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf))
-            result = ctrl
-            Return result
+            Return ctrl
         End Function
 
         ''' <summary>
@@ -141,47 +125,32 @@ Namespace ASP
         ''' </summary>
         <DebuggerNonUserCode()>
         Private Function __BuildControlOpConsult() As HtmlForm
-            Dim result As HtmlForm
             Dim form As New HtmlForm()
             OpConsult = form
             form.ID = "OpConsult"
-            Dim scriptManagerCtrl As ScriptManager
-            Dim idLabel, nameLabel, dobLabel, ageLabel As HtmlGenericControl
-            Dim progressCtrl As UpdateProgress
-            Dim printOptField As HtmlInputHidden
-            Dim mainFrame As HtmlGenericControl
             Dim parser As IParserAccessor = form
             parser.AddParsedSubObject(New LiteralControl(vbCrLf))
-            scriptManagerCtrl = __BuildControlScriptManager1()
-            parser.AddParsedSubObject(scriptManagerCtrl)
+            parser.AddParsedSubObject(__BuildControlScriptManager1())
             ' The ID, name, birth date and age labels sit inside this div, which starts hidden.
             ' The script shows it only for ToolType 5 and 8.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<div id=""divPantientInfoTop"" " & vbCrLf & "style=""position: absolute;top: 10px;left: 35%;z-index: 30;font-size: 14px;display: none;"">" & vbCrLf))
-            idLabel = __BuildControllblid()
-            parser.AddParsedSubObject(idLabel)
+            parser.AddParsedSubObject(__BuildControllblid())
             parser.AddParsedSubObject(New LiteralControl("&nbsp;" & vbCrLf))
-            nameLabel = __BuildControllblname()
-            parser.AddParsedSubObject(nameLabel)
+            parser.AddParsedSubObject(__BuildControllblname())
             parser.AddParsedSubObject(New LiteralControl("&nbsp;" & vbCrLf))
-            dobLabel = __BuildControllbldob()
-            parser.AddParsedSubObject(dobLabel)
+            parser.AddParsedSubObject(__BuildControllbldob())
             parser.AddParsedSubObject(New LiteralControl("&nbsp;" & vbCrLf))
-            ageLabel = __BuildControllblAge()
-            parser.AddParsedSubObject(ageLabel)
+            parser.AddParsedSubObject(__BuildControllblAge())
             ' Resource slice 0 to 425 closes the label area. The render method's first slice
             ' starts at 425.
             parser.AddParsedSubObject(Me.CreateResourceBasedLiteralControl(0, 425, True))
-            progressCtrl = __BuildControlupdateProgress1()
-            parser.AddParsedSubObject(progressCtrl)
+            parser.AddParsedSubObject(__BuildControlupdateProgress1())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & vbCrLf & vbCrLf & "</div>" & vbCrLf & vbCrLf & "<div id=""divSaveMessage"" style="""">Data saved successfully</div>" & vbCrLf))
-            printOptField = __BuildControlhdnRadPrintOpt()
-            parser.AddParsedSubObject(printOptField)
+            parser.AddParsedSubObject(__BuildControlhdnRadPrintOpt())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<div id=""divErrorMessage"" style=""""></div>" & vbCrLf))
-            mainFrame = __BuildControlDivMainPage()
-            parser.AddParsedSubObject(mainFrame)
+            parser.AddParsedSubObject(__BuildControlDivMainPage())
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<iframe id=""divTreatmentprint"" style=""display:none"">" & vbCrLf & vbCrLf & "</iframe>" & vbCrLf & "<div id=""divPageLoad"" style=""display: none;""></div>" & vbCrLf))
-            result = form
-            Return result
+            Return form
         End Function
 
         <DebuggerNonUserCode()>
@@ -189,9 +158,8 @@ Namespace ASP
             ' Culture is set before the tree is built, so culture-dependent values created during
             ' construction use it.
             InitializeCulture()
-            Dim form As HtmlForm = __BuildControlOpConsult()
             Dim parser As IParserAccessor = __ctrl
-            parser.AddParsedSubObject(form)
+            parser.AddParsedSubObject(__BuildControlOpConsult())
             __ctrl.SetRenderMethodDelegate(New RenderMethod(AddressOf __Render__control1))
         End Sub
 

@@ -131,7 +131,7 @@ Namespace ASP
             Dim parser As IParserAccessor = form
             parser.AddParsedSubObject(New LiteralControl(vbCrLf))
             parser.AddParsedSubObject(__BuildControlScriptManager1())
-            ' The ID, name, birth date and age labels sit inside this div, which starts hidden.
+            ' The ID, name, gender and age labels sit inside this div, which starts hidden.
             ' The script shows it only for ToolType 5 and 8.
             parser.AddParsedSubObject(New LiteralControl(vbCrLf & "<div id=""divPantientInfoTop"" " & vbCrLf & "style=""position: absolute;top: 10px;left: 35%;z-index: 30;font-size: 14px;display: none;"">" & vbCrLf))
             parser.AddParsedSubObject(__BuildControllblid())
